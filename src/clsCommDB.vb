@@ -26,7 +26,7 @@ Namespace Global.clsCommDB
         Public mintIdotzSEQ_999 As Integer
 
         Private ReadOnly mstrIniPath As String =
-            Path.GetDirectoryName(GetType(mclsCommDB).Assembly.Location) & C_FILE_INI
+            AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & C_FILE_INI
 
         Public Sub New()
             Try

@@ -34,7 +34,7 @@ Public Class frmDENP_GET
         gblnOutFlag = False
         Dim dtb As New DataTable
         Using cmd As New NpgsqlCommand("SELECT S_DATE AS ""処理日付"", TENPO AS ""部署"", DENP AS ""伝票番号"", MIN(TANTO) AS ""担当者""," &
-                                       " COUNT(*) AS ""行数"", SUM(UKEI) AS ""合計"", KUBN, DDATE, SEQ FROM IDOTZ" &
+                                       " COUNT(*) AS ""行数"", SUM(UKEI) AS ""合計"", KUBN AS ""KUBN"", DDATE AS ""DDATE"", SEQ AS ""SEQ"" FROM IDOTZ" &
                                        " WHERE KAISYA = @KAISYA AND KUBN = @KUBN AND (@TENPO = 0 OR TENPO = @TENPO)" &
                                        " AND (@S_DATE = 99999999 OR S_DATE = @S_DATE) AND (@DDATE = 99999999 OR DDATE = @DDATE)" &
                                        " AND (@TANTO = 0 OR TANTO = @TANTO) AND (@DENP = 0 OR DENP = @DENP)" &

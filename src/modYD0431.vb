@@ -88,7 +88,7 @@ Module modYD0431
 
     ''' <summary>Takes the shared settings, the program path and id. False ends the program.</summary>
     Public Function fncStartMain() As Boolean
-        gstrAPL_PATH = IO.Path.GetDirectoryName(GetType(modYD0431).Assembly.Location)
+        gstrAPL_PATH = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
         gstrPGMID = "YD0431"
 
         With gobjCommDB.Xml初期設定
@@ -145,7 +145,7 @@ Module modYD0431
         End Select
 
         Dim dtb As New DataTable
-        Using cmd As New NpgsqlCommand("SELECT CD, NM FROM " & strTable &
+        Using cmd As New NpgsqlCommand("SELECT CD AS ""CD"", NM AS ""NM"" FROM " & strTable &
                                        " WHERE KAISYA = @KAISYA AND CD BETWEEN @FROM AND @TO" &
                                        If(intMaster = 13, " AND KIND = @KIND", "") & " ORDER BY CD", gobjCommDB.mcnnMate)
             With cmd.Parameters
@@ -225,7 +225,7 @@ Namespace My
     ''' <summary>The started program is a custom Sub Main, whose My.Application has no DoEvents of its own.</summary>
     Partial Friend Class MyApplication
         Public Sub DoEvents()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         End Sub
     End Class
 End Namespace
