@@ -21,16 +21,16 @@ Public Class mFrmMCalender
 
     Private Sub calDate_DateSelected(ByVal sender As Object, ByVal e As DateRangeEventArgs) Handles calDate.DateSelected
         mblnOutFlag = True
-        Close()
+        DialogResult = DialogResult.OK
     End Sub
 
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
         Select Case keyData
             Case Keys.Enter
                 mblnOutFlag = True
-                Close()
+                DialogResult = DialogResult.OK
             Case Keys.Escape
-                Close()
+                DialogResult = DialogResult.Cancel
             Case Else
                 Return MyBase.ProcessCmdKey(msg, keyData)
         End Select

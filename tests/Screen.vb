@@ -14,10 +14,10 @@ Module Screen
     Private mfrmSeen As Form
 
     ''' <summary>
-    ''' strSet: "Xml担当者=1002" and the like for the shared settings file. With blnSlip5 slip 5 of
-    ''' 2026/12/15, department 101 is stored: account 11 1 × 1,000 and account 12 2 × 300.
+    ''' strSet: "Xml担当者=1002" and the like for the shared settings file. With intSlip above 0
+    ''' that slip is stored first (subSlip).
     ''' </summary>
-    Public Function fncStart(ByVal blnSlip5 As Boolean, ParamArray strSet() As String) As frmYD0431
+    Public Function fncStart(ByVal intSlip As Integer, ParamArray strSet() As String) As frmYD0431
         For Each strFile As String In {"共通設定.xml", "YD0431_経費入力.xml"}
             If Not mdicFile.ContainsKey(strFile) Then mdicFile(strFile) = IO.File.ReadAllText(strIniPath & strFile)
             IO.File.WriteAllText(strIniPath & strFile, mdicFile(strFile))
@@ -28,10 +28,7 @@ Module Screen
         Next strItem
         xdoc.Save(strIniPath & "共通設定.xml")
         fncSQL("DELETE FROM IDOTZ")
-        If blnSlip5 Then
-            fncSQL("INSERT INTO IDOTZ VALUES (1, 20261215, 101, 51, 5, 1, 1, 101, 20261215, 11, 1, 1000, 1000, 1001, 'メモ', 1, 1001, 'YD0431')," &
-                   " (1, 20261215, 101, 51, 5, 1, 2, 101, 20261215, 12, 2, 300, 600, 1001, '', 1, 1001, 'YD0431')")
-        End If
+        If intSlip > 0 Then subSlip(intSlip)
 
         gobjCommDB = Nothing
         lstMsg.Clear()
@@ -44,6 +41,18 @@ Module Screen
         frm.Show()
         subPump(Function() frm.pnlKey.Enabled)
         Return frm
+    End Function
+
+    ''' <summary>Stores a slip of 2026/12/15, department 101: account 11 1 × 1,000 and account 12 2 × 300.</summary>
+    Public Sub subSlip(ByVal intDENP As Integer)
+        fncSQL("INSERT INTO IDOTZ VALUES (1, 20261215, 101, 51, " & intDENP & ", 1, 1, 101, 20261215, 11, 1, 1000, 1000, 1001, 'メモ', 1, 1001, 'YD0431')," &
+               " (1, 20261215, 101, 51, " & intDENP & ", 1, 2, 101, 20261215, 12, 2, 300, 600, 1001, '', 1, 1001, 'YD0431')")
+    End Sub
+
+    ''' <summary>The stored lines as "slip,line,account,quantity,amount,line amount,memo".</summary>
+    Public Function fncLines() As String()
+        Return fncSQL("SELECT DENP, GYO, FRKUBN, KOSU, UKIN, UKEI, MEMO FROM IDOTZ ORDER BY DENP, GYO").Rows.Cast(Of DataRow).
+            Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
     End Function
 
     Public Function fncSQL(ByVal strSQL As String) As DataTable

@@ -2,7 +2,7 @@
 Public Class StartTests
     <Fact>
     Public Sub Start_SignsInConfiguredStaffAndOffersNextNumber()
-        Dim frm As frmYD0431 = fncStart(True)
+        Dim frm As frmYD0431 = fncStart(5)
         Assert.Equal("1001", frm.CntHP.mcntHP_NAME(8))
         Assert.Equal("山田 太郎", frm.CntHP.mcntHP_NAME(9))
         Assert.Equal("総務部", frm.lblOutTenpoNM.Text)
@@ -15,7 +15,7 @@ Public Class StartTests
     Public Sub UnknownStaff_ListPickWithPasswordWrongThenRight()
         subAnswer(fncPick("CD", 1002), fncPassword("1111"), fncButton(DialogResult.OK),
                   fncPick("CD", 1002), fncPassword("1234"))
-        Dim frm As frmYD0431 = fncStart(False, "Xml担当者=9999")
+        Dim frm As frmYD0431 = fncStart(0, "Xml担当者=9999")
         Assert.Equal({"担当者一覧", "パスワード入力", "パスワードが違います。担当者入力できません", "担当者一覧", "パスワード入力"}, lstMsg)
         Assert.Equal("1002", frm.CntHP.mcntHP_NAME(8))
         Assert.Equal("佐藤 花子", frm.CntHP.mcntHP_NAME(9))
@@ -25,7 +25,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub ShiftF1_ChangesSignedInStaff()
-        Dim frm As frmYD0431 = fncStart(False)
+        Dim frm As frmYD0431 = fncStart(0)
         subAnswer(fncPick("CD", 1002), fncPassword("1234"))
         subKey(frm, Keys.ShiftKey)
         subKey(frm, Keys.F1 Or Keys.Shift)
@@ -37,7 +37,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub F1_ClosesAndWritesStaffBack()
-        Dim frm As frmYD0431 = fncStart(False, "Xml担当Level=0")
+        Dim frm As frmYD0431 = fncStart(0, "Xml担当Level=0")
         subKey(frm, Keys.F1)
         subPump(Function() frm.IsDisposed)
         Assert.True(frm.IsDisposed)
