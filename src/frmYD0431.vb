@@ -1453,7 +1453,8 @@ Public Class frmYD0431
 
     Private Sub cboOutTenpo_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboOutTenpo.DropDownClosed
 
-        cboOutTenpo.Width -= lblOutTenpoNM.Width
+        ' Only while widened: Mono raises DropDownClosed twice when a pick moves the focus.
+        If cboOutTenpo.Width > lblOutTenpoNM.Width Then cboOutTenpo.Width -= lblOutTenpoNM.Width
         txtTanto.Focus()
 
     End Sub
@@ -1464,7 +1465,6 @@ Public Class frmYD0431
         lblOutTenpoNM.Text = gdtbTENPO.Rows(cboOutTenpo.SelectedIndex).Item("NM").ToString
 
 
-        cboOutTenpo.Width -= lblOutTenpoNM.Width
         txtTanto.Focus()
 
     End Sub
@@ -1475,7 +1475,7 @@ Public Class frmYD0431
     End Sub
 
     Private Sub cboTanto_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTanto.DropDownClosed
-        cboTanto.Width -= lblTantoNM.Width
+        If cboTanto.Width > lblTantoNM.Width Then cboTanto.Width -= lblTantoNM.Width
         txtBiko.Focus()
     End Sub
 
@@ -1486,7 +1486,6 @@ Public Class frmYD0431
         txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("CD").ToString
         lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("NM").ToString
 
-        cboTanto.Width -= lblTantoNM.Width
         txtBiko.Focus()
 
     End Sub

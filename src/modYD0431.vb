@@ -213,9 +213,9 @@ Module modYD0431
         Dim txtDate As Control = CType(sender, Control)
         With My.Forms.mFrmMCalender
             .mblnOutFlag = False
-            .calDate.SetDate(If(IsDate(txtDate.Text), CDate(txtDate.Text), Today))
+            .mdatDate = If(IsDate(txtDate.Text), CDate(txtDate.Text), Today)
             .ShowDialog()
-            If .mblnOutFlag Then txtDate.Text = .calDate.SelectionStart.ToString("yyyy/MM/dd")
+            If .mblnOutFlag Then txtDate.Text = .mdatDate.ToString("yyyy/MM/dd")
         End With
     End Sub
 

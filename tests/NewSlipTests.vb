@@ -69,9 +69,11 @@ Public Class NewSlipTests
     Public Sub Calendar_PickFillsDateAndCloseLeavesIt()
         Dim frm As frmYD0431 = fncStart(0)
         subAnswer(Sub(f)
-                      CType(f, mFrmMCalender).calDate.SetDate(#12/24/2026#)
+                      Dim grd As DataGridView = CType(f.Controls.Find("grdDay", True)(0), DataGridView)
+                      grd.CurrentCell = grd(4, 3)
                       fncCall(f, "ProcessCmdKey", New Message, Keys.Enter)
                   End Sub)
+        frm.txtSDate.Text = "2026/12/15"
         frm.txtSDate.Focus()
         subKey(frm.txtSDate, Keys.Home)
         Assert.Equal("2026/12/24", frm.txtSDate.Text)

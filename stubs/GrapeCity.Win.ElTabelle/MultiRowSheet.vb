@@ -120,6 +120,7 @@ Public Class MultiRowSheet
         End With
         txtEdit.Visible = False
         txtEdit.BorderStyle = BorderStyle.None
+        txtEdit.AutoSize = False
         Controls.Add(grdSheet)
     End Sub
 
