@@ -120,7 +120,7 @@ Public Class MultiRowSheet
         End With
         txtEdit.Visible = False
         txtEdit.BorderStyle = BorderStyle.None
-        txtEdit.AutoSize = False
+        txtEdit.Multiline = True
         Controls.Add(grdSheet)
     End Sub
 
