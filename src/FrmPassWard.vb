@@ -14,15 +14,9 @@ Namespace FrmPassWard
         Private ReadOnly btnCancel As New Button
 
         Public Sub New()
+            subSetDialog(Me, "パスワード入力")
             With Me
-                .Text = "パスワード入力"
-                .FormBorderStyle = FormBorderStyle.FixedDialog
-                .StartPosition = FormStartPosition.CenterScreen
-                .MaximizeBox = False
-                .MinimizeBox = False
-                .ShowInTaskbar = False
                 .ClientSize = New Size(300, 110)
-                .Font = New Font("ＭＳ ゴシック", 11.25!)
                 .AcceptButton = btnOK
                 .CancelButton = btnCancel
             End With

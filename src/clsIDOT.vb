@@ -147,26 +147,21 @@ Namespace Global.clsIDOT
 
         ''' <summary>Stores the slip under the key's next sequence number.</summary>
         Public Function FncIdotz_Insert_Syori() As Boolean
-            Using trn As NpgsqlTransaction = mcnnMate.BeginTransaction()
-                Try
-                    Using cmd As NpgsqlCommand = fncCommand("SELECT COALESCE(MAX(SEQ), 0) + 1 FROM IDOTZ" & C_WHERE_KEY, trn)
-                        mudtKey.intSEQ = CInt(cmd.ExecuteScalar())
-                    End Using
-                    subInsertLines(trn)
-                    trn.Commit()
-                    Return True
-                Catch ex As Exception
-                    Return False
-                End Try
-            End Using
+            Return fncStoreLines("SELECT COALESCE(MAX(SEQ), 0) + 1 FROM IDOTZ" & C_WHERE_KEY,
+                                 Sub(cmd) mudtKey.intSEQ = CInt(cmd.ExecuteScalar()))
         End Function
 
         ''' <summary>Makes the stored slip's lines the screen's unticked lines.</summary>
         Public Function FncIdotz_Update_Syori() As Boolean
+            Return fncStoreLines("DELETE FROM IDOTZ" & C_WHERE_FULLKEY, Sub(cmd) cmd.ExecuteNonQuery())
+        End Function
+
+        ''' <summary>Runs strSQL, then stores the lines, in one transaction. False on an error.</summary>
+        Private Function fncStoreLines(ByVal strSQL As String, ByVal actRun As Action(Of NpgsqlCommand)) As Boolean
             Using trn As NpgsqlTransaction = mcnnMate.BeginTransaction()
                 Try
-                    Using cmd As NpgsqlCommand = fncCommand("DELETE FROM IDOTZ" & C_WHERE_FULLKEY, trn)
-                        cmd.ExecuteNonQuery()
+                    Using cmd As NpgsqlCommand = fncCommand(strSQL, trn)
+                        actRun(cmd)
                     End Using
                     subInsertLines(trn)
                     trn.Commit()

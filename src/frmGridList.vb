@@ -10,16 +10,8 @@ Public MustInherit Class frmGridList
     Protected WithEvents btnOK As New Button
 
     Public Sub New(ByVal strTitle As String)
-        With Me
-            .Text = strTitle
-            .FormBorderStyle = FormBorderStyle.FixedDialog
-            .StartPosition = FormStartPosition.CenterScreen
-            .MaximizeBox = False
-            .MinimizeBox = False
-            .ShowInTaskbar = False
-            .Size = New Size(560, 475)
-            .Font = New Font("ＭＳ ゴシック", 11.25!)
-        End With
+        subSetDialog(Me, strTitle)
+        Size = New Size(560, 475)
         With grdList
             .Name = "grdList"
             .Dock = DockStyle.Fill

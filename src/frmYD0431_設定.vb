@@ -9,16 +9,8 @@ Public Class frmYD0431_設定
     Private WithEvents btn登録 As New Button
 
     Public Sub New()
-        With Me
-            .Text = "YD0431 画面設定"
-            .FormBorderStyle = FormBorderStyle.FixedDialog
-            .StartPosition = FormStartPosition.CenterScreen
-            .MaximizeBox = False
-            .MinimizeBox = False
-            .ShowInTaskbar = False
-            .ClientSize = New Size(1000, 240)
-            .Font = New Font("ＭＳ ゴシック", 11.25!)
-        End With
+        subSetDialog(Me, "YD0431 画面設定")
+        ClientSize = New Size(1000, 240)
         With grd項目
             .Name = "grd項目"
             .Bounds = New Rectangle(8, 8, 984, 180)

@@ -13,16 +13,8 @@ Public Class mFrmMCalender
     Private mdatFirst As Date               '表の最初の日 (日曜日)
 
     Public Sub New()
-        With Me
-            .Text = "カレンダー"
-            .FormBorderStyle = FormBorderStyle.FixedDialog
-            .StartPosition = FormStartPosition.CenterScreen
-            .MaximizeBox = False
-            .MinimizeBox = False
-            .ShowInTaskbar = False
-            .ClientSize = New Size(270, 226)
-            .Font = New Font("ＭＳ ゴシック", 11.25!)
-        End With
+        subSetDialog(Me, "カレンダー")
+        ClientSize = New Size(270, 226)
         Dim btnPrev As New Button With {.Text = "<", .Bounds = New Rectangle(8, 6, 32, 26)}
         Dim btnNext As New Button With {.Text = ">", .Bounds = New Rectangle(230, 6, 32, 26)}
         AddHandler btnPrev.Click, Sub() subShowMonth(mdatDate.AddMonths(-1))

@@ -208,6 +208,19 @@ Module modYD0431
         Return intValue
     End Function
 
+    ''' <summary>The look of the program's dialogs.</summary>
+    Public Sub subSetDialog(ByVal frm As Form, ByVal strTitle As String)
+        With frm
+            .Text = strTitle
+            .FormBorderStyle = FormBorderStyle.FixedDialog
+            .StartPosition = FormStartPosition.CenterScreen
+            .MaximizeBox = False
+            .MinimizeBox = False
+            .ShowInTaskbar = False
+            .Font = New Font("ＭＳ ゴシック", 11.25!)
+        End With
+    End Sub
+
     ''' <summary>Shows the calendar on the date of the field and writes the pick into it.</summary>
     Public Sub subShowCalendar(ByVal sender As Object)
         Dim txtDate As Control = CType(sender, Control)
