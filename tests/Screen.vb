@@ -32,11 +32,10 @@ Module Screen
 
         gobjCommDB = Nothing
         lstMsg.Clear()
-        If mtmrAnswer Is Nothing Then
-            mtmrAnswer = New Timer With {.Interval = 50}
-            AddHandler mtmrAnswer.Tick, AddressOf tmrAnswer_Tick
-            mtmrAnswer.Start()
-        End If
+        ' Made again for each start, on the thread that runs this test.
+        mtmrAnswer?.Dispose()
+        mtmrAnswer = New Timer With {.Interval = 50, .Enabled = True}
+        AddHandler mtmrAnswer.Tick, AddressOf tmrAnswer_Tick
         Dim frm As New frmYD0431
         frm.Show()
         subPump(Function() frm.pnlKey.Enabled)
