@@ -198,13 +198,13 @@ Module modYD0431
     ''' <summary>A number from text, 0 when there is none. "2026/12/15" gives 20261215.</summary>
     Public Function fncCheck_CLng(ByVal objValue As Object) As Long
         Dim lngValue As Long
-        Long.TryParse(Replace(Convert.ToString(objValue), "/", "").Trim, lngValue)
+        Long.TryParse(Convert.ToString(objValue).Replace("/", "").Trim, lngValue)
         Return lngValue
     End Function
 
     Public Function fncCheck_CInt(ByVal objValue As Object) As Integer
         Dim intValue As Integer
-        Integer.TryParse(Replace(Convert.ToString(objValue), "/", "").Trim, intValue)
+        Integer.TryParse(Convert.ToString(objValue).Replace("/", "").Trim, intValue)
         Return intValue
     End Function
 

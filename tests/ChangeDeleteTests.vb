@@ -61,4 +61,17 @@ Public Class ChangeDeleteTests
         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
         frm.Close()
     End Sub
+
+    <Fact>
+    Public Sub EmptySlipNumber_IsAskedFor()
+        Dim frm As frmYD0431 = fncStart(5)
+        subKey(frm, Keys.F7)
+        frm.txtSDate.Text = "2026/12/15"
+        subAnswer(fncButton(DialogResult.OK))
+        subEnter(frm.txtDenp, "")
+        Assert.Equal({"伝票番号の入力がありません"}, lstMsg)
+        Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
+        Assert.False(frm.IsDisposed)
+        frm.Close()
+    End Sub
 End Class
