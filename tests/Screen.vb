@@ -8,7 +8,7 @@ Module Screen
     Public ReadOnly lstMsg As New List(Of String)
     Public ReadOnly strIniPath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI") & "/"
     Private ReadOnly mqueAnswer As New Queue(Of Action(Of Form))
-    Private ReadOnly mdicFile As New Dictionary(Of String, String)
+    Private ReadOnly strSrcPath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "INI") & "/"
     Private mtmrAnswer As Timer
     Private mdatModal As Date
     Private mfrmSeen As Form
@@ -19,8 +19,8 @@ Module Screen
     ''' </summary>
     Public Function fncStart(ByVal intSlip As Integer, ParamArray strSet() As String) As frmYD0431
         For Each strFile As String In {"共通設定.xml", "YD0431_経費入力.xml"}
-            If Not mdicFile.ContainsKey(strFile) Then mdicFile(strFile) = IO.File.ReadAllText(strIniPath & strFile)
-            IO.File.WriteAllText(strIniPath & strFile, mdicFile(strFile))
+            ' The shipped files: a run before this one may have left the copies changed.
+            IO.File.Copy(strSrcPath & strFile, strIniPath & strFile, True)
         Next strFile
         Dim xdoc As XDocument = XDocument.Load(strIniPath & "共通設定.xml")
         For Each strItem As String In strSet
