@@ -1252,9 +1252,7 @@ Public Class frmYD0431
         Dim strMsg As String = ""
 
 
-        ' Starts at the staff field, so this loop does not catch an empty department. The
-        ' department is only looked up in the master below.
-        For intI = KeyCtrl.担当者 To KeyCtrl.伝票番号
+        For intI = KeyCtrl.店舗 To KeyCtrl.伝票番号
             If intI = KeyCtrl.備考 Then Continue For
 
             If mctrlKey(intI).Text = "" Then
@@ -1321,7 +1319,7 @@ Public Class frmYD0431
         Dim strMsg As String = ""
 
 
-        For intI = KeyCtrl.担当者 To KeyCtrl.伝票番号
+        For intI = KeyCtrl.店舗 To KeyCtrl.伝票番号
             If intI = KeyCtrl.備考 Then Continue For
             If intI = KeyCtrl.担当者 Then Continue For
             ' A value of 0 counts as missing. Staff and note are not needed to find a slip.
