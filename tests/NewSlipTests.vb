@@ -33,7 +33,7 @@ Public Class NewSlipTests
     <Theory>
     <InlineData("*", "データが完全に入力されていません。 処理を中止します。")>
     <InlineData("date", "処理日の入力がありません")>
-    <InlineData("", "部署番号の入力がありません")>
+    <InlineData("no tenpo", "部署番号の入力がありません")>
     <InlineData("tenpo", "部署番号の登録がありません")>
     <InlineData("tanto", "担当者番号の登録がありません")>
     <InlineData("kamoku", "この科目コードは登録されていません。")>
@@ -53,9 +53,9 @@ Public Class NewSlipTests
         Select Case strCase
             Case "*"
                 subKey(frm, Keys.F12)
-            Case "date", ""
+            Case "date", "no tenpo"
                 subCells(frm.mrsMEISAI, "11", Nothing, "100", Nothing)
-                CType(If(strCase = "", frm.txtOutTenpo, frm.txtSDate), TextBox).Text = ""
+                CType(If(strCase = "no tenpo", frm.txtOutTenpo, frm.txtSDate), TextBox).Text = ""
                 subKey(frm, Keys.F12)
             Case "kamoku"
                 subCells(frm.mrsMEISAI, "99")
