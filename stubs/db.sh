@@ -12,7 +12,10 @@ if [ ! -f "$data/PG_VERSION" ]; then
     mkdir -p "$data" && chown postgres "$data"
     run "$bin/initdb" -D "$data" -A trust -E UTF8 --locale=C.UTF-8 >/dev/null
 fi
-if ! run "$bin/pg_ctl" -D "$data" status >/dev/null 2>&1; then
+# pg_ctl status can take a stale postmaster.pid for a live server when its PID is reused,
+# so ask the port itself and clear a stale lock file before starting.
+if ! "$bin/pg_isready" -q -h 127.0.0.1 -p $port; then
+    rm -f "$data/postmaster.pid" /tmp/.s.PGSQL.$port.lock
     run "$bin/pg_ctl" -D "$data" -l "$data/log" -w \
         -o "-h 127.0.0.1 -p $port -k /tmp" start >/dev/null
 fi
