@@ -459,9 +459,9 @@ Public Class frmYD0431
                 CntFP.cntsubFP_Disp(1)
 
             Case F設定  '設定
-                Dim frmYD0431_设定 As New frmYD0431_設定
-                frmYD0431_设定.ShowDialog()
-                If frmYD0431_设定.DialogResult = DialogResult.Yes Then
+                Dim frm設定 As New frmYD0431_設定
+                frm設定.ShowDialog()
+                If frm設定.DialogResult = DialogResult.Yes Then
                     subSaveMyXML()
 
                     subXml_画面定義_Read()
@@ -471,7 +471,7 @@ Public Class frmYD0431
                     sub画面初期化(True)
                 End If
 
-                frmYD0431_设定 = Nothing
+                frm設定 = Nothing
 
                 CntFP.cntsubFP_Disp(1)
                 subSetFocus_KeyControl()
