@@ -946,8 +946,7 @@ Public Class frmYD0431
             .AlternateMRowColor = True
             .MRowColorPattern = New Color() {Color.White, Color.FromArgb(192, 255, 255)}
 
-            Dim action0 As MKeyAction = MKeyAction.EditNextRowCell
-            .Shortcuts.Add(Keys.Enter, New MKeyAction() {action0})
+            .Shortcuts.Add(Keys.Enter, New MKeyAction() {MKeyAction.EditNextRowCell})
 
             .Shortcuts.Add(Keys.F4, New Integer() {-1})
             .KeepHighlighted = False
@@ -1639,7 +1638,6 @@ Public Class frmYD0431
         '----------------------------------------
         Dim intRow As Integer = mrsMEISAI.ActiveMRowIndex
         Dim blnArrow As Boolean = False
-        blnArrow = False
         If Not e.MoveStatus = MoveStatus.Validated Then blnArrow = True
 
         If fncCheckSet_MrsValue(sender, blnArrow) Then
