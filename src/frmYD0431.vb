@@ -1675,7 +1675,7 @@ Public Class frmYD0431
 
         ' Row indexes 0 to 99 are allowed. A row at 100 or beyond is removed again.
         If 100 <= intRow Then
-            strMsg = "登録は最大 " & CStr(100) & "行までです。  追加出来ません。"
+            strMsg = "登録は最大 100行までです。  追加出来ません。"
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             mrsMEISAI.KeyAction(MKeyAction.EditDeleteRow)
             Return False
