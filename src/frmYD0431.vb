@@ -1713,8 +1713,8 @@ Public Class frmYD0431
                 mrsMEISAI(intRow, "UKEI").Value = CType(mrsMEISAI(intRow, "UKIN").Value, Decimal) * decKOSU
 
             Case "UKIN" '金額
-                Dim decUIN As Decimal = CType(mrsMEISAI.ActiveCell.Text, Decimal)
-                mrsMEISAI(intRow, "UKEI").Value = CType(mrsMEISAI(intRow, "KOSU").Value, Decimal) * decUIN
+                Dim decUKIN As Decimal = CType(mrsMEISAI.ActiveCell.Text, Decimal)
+                mrsMEISAI(intRow, "UKEI").Value = CType(mrsMEISAI(intRow, "KOSU").Value, Decimal) * decUKIN
 
         End Select
 
