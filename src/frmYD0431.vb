@@ -1592,10 +1592,9 @@ Public Class frmYD0431
 
             Case Keys.Home
                 If mrsMEISAI.ActiveCellKey = "KAMOKU" Then '科目コード
-                    ' F担当 equals 13, the master number that fnc検索ByMasterGet sets to sub-list 51,
-                    ' the account list. Case 13 there moves no focus, so this code moves to the
-                    ' quantity cell itself.
-                    Dim intMaster As Integer = F担当
+                    ' Master 13 is sub-list 51, the account list, in fnc検索ByMasterGet. Case 13
+                    ' there moves no focus, so this code moves to the quantity cell itself.
+                    Dim intMaster As Integer = 13
                     Dim intKAMOKU As Integer
                     intKAMOKU = CType(Me.fnc検索ByMasterGet(intMaster, Nothing), Integer)
                     If -1 < intKAMOKU Then
@@ -1620,7 +1619,7 @@ Public Class frmYD0431
         ' two X positions stored by subSet_MrsPropaty.
         If mrsMEISAI.ActiveCellKey = "KAMOKU" _
             And (mintPosX1_mrsKAMOKU < mintMouseX And mintMouseX < mintPosX2_mrsKAMOKU) Then '科目コード
-            Dim intMaster As Integer = F担当
+            Dim intMaster As Integer = 13
             Dim intKAMOKU As Integer
             intKAMOKU = CType(Me.fnc検索ByMasterGet(intMaster, Nothing), Integer)
             If -1 < intKAMOKU Then
